@@ -61,6 +61,7 @@ Partial Class AdvancedFileSelector
         Me.SplitContainer1.Panel2.Controls.Add(Me.m_removeAllButton)
         Me.SplitContainer1.Panel2.Controls.Add(Me.btnAdd)
         Me.SplitContainer1.Panel2.Controls.Add(Me.btnRemove)
+        Me.SplitContainer1.Panel2Collapsed = True
         Me.SplitContainer1.Panel2MinSize = 0
         Me.SplitContainer1.Size = New System.Drawing.Size(697, 260)
         Me.SplitContainer1.SplitterDistance = 350
@@ -103,6 +104,7 @@ Partial Class AdvancedFileSelector
         'm_expList
         '
         Me.m_expList.AllowColumnReorder = True
+        Me.m_expList.AllowDrop = True
         Me.m_expList.AllowNewFolders = False
         Me.m_expList.AllowRename = False
         Me.m_expList.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _

@@ -78,6 +78,7 @@ Public Class AdvancedFileSelectorTests
     Public Sub DroppedFilesAreAdded()
         Using folder As New TempFolder("a.txt", "b.txt")
             Dim selector As AdvancedFileSelector = NewSelector(folder)
+            Assert.True(selector.AllowDragDrop)
             Dim drop As New DragEventArgs(New DataObject(DataFormats.FileDrop, {folder.Item("a.txt"), folder.Item("b.txt")}), 0, 0, 0, DragDropEffects.All, DragDropEffects.None)
             Raise(selector.ExpList, "OnDragEnter", drop)
             Assert.Equal(DragDropEffects.Copy, drop.Effect)
@@ -88,16 +89,15 @@ Public Class AdvancedFileSelectorTests
 
     <Fact>
     Public Sub SelectionModeCollapsesOrShowsTheListPane()
-        Using folder As New TempFolder()
-            Dim selector As AdvancedFileSelector = NewSelector(folder)
-            Dim modes As New List(Of SelectionModes)
-            AddHandler selector.SelectionModeChanged, Sub(sender, e) modes.Add(e.SelectionMode)
-            selector.SelectionMode = SelectionModes.Regular
-            Assert.False(selector.ExpList.Visible)
-            selector.SelectionMode = SelectionModes.Advanced
-            Assert.True(selector.ExpList.Visible)
-            Assert.Equal(New SelectionModes() {SelectionModes.Regular, SelectionModes.Advanced}, modes.ToArray())
-        End Using
+        Dim selector As AdvancedFileSelector = Shown(New AdvancedFileSelector)
+        Dim modes As New List(Of SelectionModes)
+        AddHandler selector.SelectionModeChanged, Sub(sender, e) modes.Add(e.SelectionMode)
+        Assert.False(selector.ExpList.Visible)
+        selector.SelectionMode = SelectionModes.Advanced
+        Assert.True(selector.ExpList.Visible)
+        selector.SelectionMode = SelectionModes.Regular
+        Assert.False(selector.ExpList.Visible)
+        Assert.Equal(New SelectionModes() {SelectionModes.Advanced, SelectionModes.Regular}, modes.ToArray())
     End Sub
 
     <Fact>
