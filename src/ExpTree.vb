@@ -9,8 +9,7 @@ Public Class ExpTree
     Inherits TreeView
 
     ''' <summary>
-    ''' The folders the tree can start from, with Environment.SpecialFolder's values. None and
-    ''' MyComputer stand for the root of the file system.
+    ''' The folders the tree can start from, with Environment.SpecialFolder's values.
     ''' </summary>
     Public Enum StartDir
         None = -1
@@ -107,9 +106,15 @@ Public Class ExpTree
         Return path.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar
     End Function
 
+    ''' <summary>
+    ''' None, and a special folder that has no folder here (Mono gives MyComputer no path), stand
+    ''' for the root of the file system.
+    ''' </summary>
     Private Shared Function FolderPath(ByVal dir As StartDir) As String
-        If dir = StartDir.None OrElse dir = StartDir.MyComputer Then Return Path.GetPathRoot(Environment.CurrentDirectory)
-        Return Environment.GetFolderPath(CType(dir, Environment.SpecialFolder))
+        Dim folder As String = ""
+        If dir <> StartDir.None Then folder = Environment.GetFolderPath(CType(dir, Environment.SpecialFolder))
+        If Directory.Exists(folder) Then Return folder
+        Return Path.GetPathRoot(Environment.CurrentDirectory)
     End Function
 
     Private Sub LoadRoot()

@@ -25,6 +25,8 @@ Public Class BrowserTests
             Assert.DoesNotContain(".ExplorerControlsTest", root.Nodes.Cast(Of TreeNode).Select(Function(node) node.Text))
             browser.ShowHiddenFiles = True
             Assert.Contains(".ExplorerControlsTest", browser.ExpTree.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(node) node.Text))
+            browser.RootDirectory = ExpTree.StartDir.MyComputer
+            Assert.Equal(Path.GetPathRoot(Environment.CurrentDirectory), CType(browser.ExpTree.Nodes(0).Tag, CShItem).Path)
         Finally
             Directory.Delete(visible)
             Directory.Delete(hidden)
