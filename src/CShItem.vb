@@ -75,22 +75,14 @@ Public Class CShItem
     ''' The folder's direct subfolders, as CShItems.
     ''' </summary>
     Public Function GetDirectories() As ArrayList
-        Dim items As New ArrayList
-        For Each folder As String In Directory.GetDirectories(Path)
-            items.Add(New CShItem(folder))
-        Next
-        Return items
+        Return New ArrayList(Array.ConvertAll(Directory.GetDirectories(Path), Function(folder As String) New CShItem(folder)))
     End Function
 
     ''' <summary>
     ''' The folder's direct files, as CShItems.
     ''' </summary>
     Public Function GetFiles() As ArrayList
-        Dim items As New ArrayList
-        For Each file As String In Directory.GetFiles(Path)
-            items.Add(New CShItem(file))
-        Next
-        Return items
+        Return New ArrayList(Array.ConvertAll(Directory.GetFiles(Path), Function(file As String) New CShItem(file)))
     End Function
 
     Public Function CompareTo(ByVal obj As Object) As Integer Implements IComparable.CompareTo

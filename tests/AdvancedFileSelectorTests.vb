@@ -134,7 +134,9 @@ Public Class AdvancedFileSelectorTests
             Assert.False(selector.Browser.ExpList.LabelEdit)
             Assert.False(selector.ExpList.AllowColumnReorder)
             selector.ExpListTitle = "Chosen"
+            selector.ExpRightToLeft = RightToLeft.No
             Assert.Equal("Chosen", selector.ExpListTitle)
+            Assert.Equal(RightToLeft.No, selector.ExpRightToLeft)
         End Using
     End Sub
 End Class

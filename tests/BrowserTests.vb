@@ -64,13 +64,14 @@ Public Class BrowserTests
 
     <Fact>
     Public Sub SortingByAColumnAndAgainReverses()
-        Using folder As New TempFolder("sub/x", "big.txt", "a.txt")
-            File.WriteAllText(folder.Item("big.txt"), New String("x"c, 5000))
+        Using folder As New TempFolder("zsub/x", "a.txt", "b.txt")
+            File.WriteAllText(folder.Item("a.txt"), New String("x"c, 5000))
             Dim list As ExpList = NewBrowser(folder).ExpList
+            Assert.Equal({"zsub", "a.txt", "b.txt"}, Names(list))
             Raise(list, "OnColumnClick", New ColumnClickEventArgs(1))
-            Assert.Equal({"sub", "a.txt", "big.txt"}, Names(list))
+            Assert.Equal({"zsub", "b.txt", "a.txt"}, Names(list))
             Raise(list, "OnColumnClick", New ColumnClickEventArgs(1))
-            Assert.Equal({"big.txt", "a.txt", "sub"}, Names(list))
+            Assert.Equal({"a.txt", "b.txt", "zsub"}, Names(list))
         End Using
     End Sub
 
