@@ -249,7 +249,6 @@ Public Class ExpList
     ''' The item's text stays its name; subitem i shows the detail of column i.
     ''' </summary>
     Private Sub ShowDetails(ByVal item As ExpListItem)
-        item.Text = item.CShItem.DisplayName
         Do While item.SubItems.Count > 1
             item.SubItems.RemoveAt(1)
         Loop

@@ -26,6 +26,7 @@ Public Class ExpTree
 
     Public Sub New()
         LoadRoot()
+        SelectStartUpDirectory()
     End Sub
 
     <DefaultValue(GetType(StartDir), "None")> _
@@ -36,6 +37,7 @@ Public Class ExpTree
         Set(ByVal value As StartDir)
             m_rootDirectory = value
             LoadRoot()
+            SelectStartUpDirectory()
         End Set
     End Property
 
@@ -66,7 +68,7 @@ Public Class ExpTree
             m_showHiddenFiles = value
             Dim selected As TreeNode = SelectedNode
             LoadRoot()
-            If selected IsNot Nothing Then SelectFolder(CType(selected.Tag, CShItem))
+            If selected Is Nothing OrElse Not SelectFolder(CType(selected.Tag, CShItem)) Then SelectedNode = Nodes(0)
         End Set
     End Property
 
@@ -123,7 +125,6 @@ Public Class ExpTree
         Nodes.Add(root)
         LoadChildren(root)
         root.Expand()
-        SelectStartUpDirectory()
     End Sub
 
     Private Sub SelectStartUpDirectory()
