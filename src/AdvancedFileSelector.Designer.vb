@@ -61,7 +61,6 @@ Partial Class AdvancedFileSelector
         Me.SplitContainer1.Panel2.Controls.Add(Me.m_removeAllButton)
         Me.SplitContainer1.Panel2.Controls.Add(Me.btnAdd)
         Me.SplitContainer1.Panel2.Controls.Add(Me.btnRemove)
-        Me.SplitContainer1.Panel2Collapsed = True
         Me.SplitContainer1.Panel2MinSize = 0
         Me.SplitContainer1.Size = New System.Drawing.Size(697, 260)
         Me.SplitContainer1.SplitterDistance = 350
@@ -168,6 +167,7 @@ Partial Class AdvancedFileSelector
         Me.Controls.Add(Me.SplitContainer1)
         Me.Name = "AdvancedFileSelector"
         Me.Size = New System.Drawing.Size(697, 260)
+        Me.SplitContainer1.Panel2Collapsed = True
         Me.SplitContainer1.Panel1.ResumeLayout(False)
         Me.SplitContainer1.Panel2.ResumeLayout(False)
         Me.SplitContainer1.ResumeLayout(False)

@@ -95,6 +95,8 @@ Public Class AdvancedFileSelectorTests
         Assert.False(selector.ExpList.Visible)
         selector.SelectionMode = SelectionModes.Advanced
         Assert.True(selector.ExpList.Visible)
+        Assert.Equal(selector.Browser.Parent.Width - 6, selector.Browser.Width)
+        Assert.InRange(selector.ExpList.Right, selector.ExpList.Left + 1, selector.ExpList.Parent.Width)
         selector.SelectionMode = SelectionModes.Regular
         Assert.False(selector.ExpList.Visible)
         Assert.Equal(New SelectionModes() {SelectionModes.Advanced, SelectionModes.Regular}, modes.ToArray())
