@@ -221,7 +221,7 @@ Public ReadOnly Property AddFilesButton() As Button
         End Get
         Set(ByVal value As Boolean)
             m_browser.AllowRename = value
-            m_browser.AllowRename = value
+            m_expList.AllowRename = value
         End Set
     End Property
     <Category("Behavior")> _
@@ -393,13 +393,14 @@ NextItem:
     End Sub
     Private m_contextMenu As ContextMenuStrip
     ''' <summary>
-    ''' The current menu is stored before it is cleared so Unlock can restore it.
+    ''' The current menu is stored before it is cleared so Unlock can restore it. A second Lock finds
+    ''' no menu and keeps the one already stored.
     ''' </summary>
     Public Sub Lock()
         m_expList.AllowColumnReorder = False
         m_expList.AllowColumnChanges = False
         m_expList.Sortable = False
-        m_contextMenu = m_expList.ContextMenuStrip
+        If m_expList.ContextMenuStrip IsNot Nothing Then m_contextMenu = m_expList.ContextMenuStrip
         m_expList.ContextMenuStrip = Nothing
     End Sub
     ''' <summary>

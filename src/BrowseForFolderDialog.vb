@@ -279,6 +279,7 @@ Public Class OpenFileDialog
             If Not (components Is Nothing) Then
                 components.Dispose()
             End If
+            m_filedialog.Dispose()
         End If
         MyBase.Dispose(disposing)
     End Sub
@@ -587,6 +588,7 @@ Public Class SaveFileDialog
             If Not (components Is Nothing) Then
                 components.Dispose()
             End If
+            m_filedialog.Dispose()
         End If
         MyBase.Dispose(disposing)
     End Sub
