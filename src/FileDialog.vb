@@ -172,12 +172,20 @@ Public Class FileDialog
     ''' Files chosen in the list put their names in the file-name box.
     ''' </summary>
     Private Sub List_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
-        Dim names As New List(Of String)
-        For Each item As ExpListItem In browser.SelectedListItems
-            If Not item.CShItem.IsFolder Then names.Add(item.CShItem.DisplayName)
-        Next
+        Dim names As List(Of String) = ChosenFiles().ConvertAll(Function(file As CShItem) file.DisplayName)
         If names.Count > 0 Then txtFileName.Text = String.Join("; ", names.ToArray())
     End Sub
+
+    ''' <summary>
+    ''' The files chosen in the list; folders are left out.
+    ''' </summary>
+    Private Function ChosenFiles() As List(Of CShItem)
+        Dim files As New List(Of CShItem)
+        For Each item As ExpListItem In browser.SelectedListItems
+            If Not item.CShItem.IsFolder Then files.Add(item.CShItem)
+        Next
+        Return files
+    End Function
 
     Private Sub btnAccept_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnAccept.Click
         Accept()
@@ -193,11 +201,7 @@ Public Class FileDialog
     ''' </summary>
     Private Sub Accept()
         Dim items As New List(Of CShItem)
-        If m_type = DialogType.Open Then
-            For Each item As ExpListItem In browser.SelectedListItems
-                If Not item.CShItem.IsFolder Then items.Add(item.CShItem)
-            Next
-        End If
+        If m_type = DialogType.Open Then items = ChosenFiles()
         If items.Count = 0 Then
             Dim name As String = txtFileName.Text.Trim()
             If name = "" OrElse browser.ExpList.Folder Is Nothing Then Return
