@@ -244,7 +244,7 @@ Public ReadOnly Property AddFilesButton() As Button
         End Get
         Set(ByVal value As Boolean)
             m_browser.AllowColumnReorder = value
-            m_expList.AllowColumnReorder = Value
+            m_expList.AllowColumnReorder = value
         End Set
     End Property
     ''' <summary>
@@ -346,7 +346,7 @@ NextItem:
             For i As Integer = 0 To m_expList.Items.Count - 1
                 If Not m_expList.Items(i) Is Nothing Then
                     Dim item As ExpListItem = m_expList.Items(i)
-                    If itemNames.IndexOf(item.cShItem.Path) > -1 Then
+                    If itemNames.IndexOf(item.CShItem.Path) > -1 Then
                         doubleItems.Add(item)
                     End If
                     itemNames.Add(item.CShItem.Path)
