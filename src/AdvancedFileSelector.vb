@@ -95,7 +95,7 @@ Public ReadOnly Property AddFilesButton() As Button
     Private _selectionMode As SelectionModes = SelectionModes.Regular
     <Category("Behavior")> _
     <Description("Choose the selection mode.")> _
-    <DefaultValueAttribute(0)> _
+    <DefaultValueAttribute(SelectionModes.Regular)> _
     Public Property SelectionMode() As SelectionModes
         Get
             Return _selectionMode
@@ -380,8 +380,7 @@ NextItem:
         ' Without subfolders, only the folder's direct files are added, in sorted order. An empty
         ' folder adds nothing.
         If Not m_subFolders Then
-            Dim files As ArrayList = New ArrayList
-            files = folder.GetFiles
+            Dim files As ArrayList = folder.GetFiles
             If files.Count > 0 Then
                 ' ArrayList.Sort orders the items with their own CShItem comparison.
                 files.Sort()
